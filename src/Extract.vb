@@ -320,5 +320,9 @@ Module Extract
         My.Computer.FileSystem.GetFileInfo(tempName).IsReadOnly = False
 
     End Sub
+    Private Sub setFileAttributes(ByVal source As String, ByVal dest As String)
+        'Give the rewritten file the attributes of its host
+        File.SetAttributes(dest, File.GetAttributes(source))
+    End Sub
 
 End Module
